@@ -50,7 +50,7 @@ Namespace Extensions
 					If text IsNot Nothing Then
 						' Collapses runs of the same tab or line break into one, so three "\r\n"
 						' become one.
-						text = Regex.Replace(text, "(|\t|\r?\n)\1+", "$1")
+						text = Regex.Replace(text, "(\t|\r?\n)\1+", "$1")
 					End If
 				End If
 			End If
